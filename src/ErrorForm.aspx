@@ -1,0 +1,7 @@
+<%@ Page Language="VB" %>
+<!DOCTYPE html>
+<html>
+<body>
+    <p><%= Server.HtmlEncode(Request("Message")) %></p>
+</body>
+</html>
