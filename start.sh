@@ -38,5 +38,5 @@ http {
 CONF
 nginx -c /tmp/cas-nginx.conf -s stop 2>/dev/null && sleep 1 || true
 nginx -c /tmp/cas-nginx.conf
-until curl -sf http://localhost:8080/ErrorForm.aspx >/dev/null; do sleep 2; done
+curl -sf --retry 60 --retry-connrefused --retry-delay 2 -o /dev/null http://localhost:8080/ErrorForm.aspx
 echo "Open http://localhost:8080/Login.aspx?Module=Pharmacy"

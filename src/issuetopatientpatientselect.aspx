@@ -30,8 +30,8 @@
                     Date of Birth (dd/MM/yyyy) <input type="text" id="txtSearchDOB" runat="server" />
                     E-mail <input type="text" id="txtSearchEmail" runat="server" />
                     Nationality <input type="text" id="txtSearchNationality" runat="server" />
-                    <button id="btnSearch" runat="server">Search</button>
-                    <button id="btnClear" runat="server">Clear</button>
+                    <button type="button" id="btnSearch" runat="server">Search</button>
+                    <button type="button" id="btnClear" runat="server">Clear</button>
                 </ContentTemplate>
             </asp:UpdatePanel>
         </div>
