@@ -186,7 +186,9 @@ Partial Class IssueToPatientPatientSelect
             SearchListDiv.Style("Display") = "block"
 
         Catch ex As Exception
-            ' A failed search is swallowed; the grid stays empty from the clearing above.
+            ' A failed search is logged and reported; the grid stays empty from the clearing above.
+            xGenFunc.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            xGenFunc.RunScript(Me, "ShowError('Error','Patient search failed');", False)
             dt.Dispose()
         End Try
     End Sub

@@ -120,16 +120,20 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub A_failed_pick_is_logged()
+    Public Sub A_failed_pick_or_search_is_logged()
         Dim sLog As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src/App_Data/ErrorLog.txt")
         Dim iBefore As Integer = If(IO.File.Exists(sLog), IO.File.ReadAllLines(sLog).Length, 0)
         Search("txtSearchFullName", "silva")
         Diagnostics.Process.Start("pg_ctlcluster", "15 main stop").WaitForExit()
         Try
             PostBack("grdPatients", "SelectItem$0")
+            PostBack("btnSearch", "", "txtSearchFullName", "silva")
         Finally
             Diagnostics.Process.Start("pg_ctlcluster", "15 main start").WaitForExit()
         End Try
-        Assert.Contains("Method : grdPatients_RowCommand", IO.File.ReadAllLines(sLog).Skip(iBefore).Single())
+        Assert.Contains("ShowError('Error','Patient search failed')", sHtml)
+        Dim sLines() As String = IO.File.ReadAllLines(sLog).Skip(iBefore).ToArray()
+        Assert.Contains("Method : grdPatients_RowCommand", sLines(0))
+        Assert.Contains("Method : SearchPatient", sLines(1))
     End Sub
 End Class
