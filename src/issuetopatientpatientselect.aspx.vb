@@ -39,7 +39,6 @@ Partial Class IssueToPatientPatientSelect
 
                 Dim iCnt As Integer = 0
                 Dim ipno As String = ""
-                Dim str As String = ""
                 ' GridView.Rows holds only the rows of the current page, so the argument must be a
                 ' row index within that page.
                 Dim strPatientNo As String = DirectCast(grdPatients.Rows(e.CommandArgument).FindControl("hidPtNo"), HtmlInputHidden).Value.Trim
@@ -61,7 +60,7 @@ Partial Class IssueToPatientPatientSelect
                 If drIpdList.Count > 0 Then
                     iCnt = 1
                     ipno = drIpdList(0)("IP_NO")
-                    strAdmDate = (New GenFunction).GetDateString(CDate(drIpdList(0)("IPD_DATE")), "dd/MM/yyyy")
+                    strAdmDate = xGenFunc.GetDateString(CDate(drIpdList(0)("IPD_DATE")), "dd/MM/yyyy")
                     strAdmDoctor = drIpdList(0)("do_Code")
 
                 Else
@@ -79,13 +78,12 @@ Partial Class IssueToPatientPatientSelect
 
             End If
         Catch ex As Exception
-            Dim xGenFun As New GenFunction
-            xGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            xGenFunc.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
     Private Sub SearchPatient()
 
-        Dim bf As New Cylaza.Mediware.CAS.Domain.PatientBLL
+        Dim objPatientBLL As New Cylaza.Mediware.CAS.Domain.PatientBLL
         Dim cr As New Cylaza.Mediware.CAS.Core.Criteria
         ' Quotes are stripped and the values trimmed, then written back so the form shows exactly
         ' what was searched.
@@ -109,7 +107,6 @@ Partial Class IssueToPatientPatientSelect
             grdPatients.DataBind()
 
             If txtSearchPatientID.Value.Trim.Length > 0 Then
-                Dim objPatientBLL As New Cylaza.Mediware.CAS.Domain.PatientBLL
                 txtSearchPatientID.Value = objPatientBLL.PatientNumberConvert(txtSearchPatientID.Value.Trim())
                 ' The converted number is also written into the browser field by script.
                 RunScript("$('#txtSearchPatientID').val('" & System.Web.HttpUtility.JavaScriptStringEncode(txtSearchPatientID.Value) & "')")
@@ -167,7 +164,7 @@ Partial Class IssueToPatientPatientSelect
 
             End If
 
-            dt = bf.RetrieveAsDt(cr, "", "")
+            dt = objPatientBLL.RetrieveAsDt(cr, "", "")
 
             ' Val reads leading digits, so "12px" gives 12 and an empty value gives 0; at 1 or
             ' below the page size from the markup stays.
