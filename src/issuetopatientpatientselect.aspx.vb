@@ -224,11 +224,11 @@ Partial Class IssueToPatientPatientSelect
         SearchListDiv.Style("Display") = "none"
 
     End Sub
-    Public Function IsEmail(ByVal [email] As String) As Boolean
+    Public Function IsEmail(ByVal email As String) As Boolean
 
         Static emailCheck As Regex = New Regex("^[_a-z0-9-]+(.[a-z0-9-]+)@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$")
 
-        Return emailCheck.IsMatch([email])
+        Return emailCheck.IsMatch(email)
 
     End Function
 
